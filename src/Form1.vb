@@ -160,6 +160,7 @@ Public Class Form1
         Dim pos As Integer
         Dim st As Integer
         Dim cmd As ADODB.Command
+        Dim url As String = "https://download.example/import.php"
 
         ' A missing uid or pas row leaves the variable Nothing, and the concatenation in the
         ' request turns it into an empty string.
@@ -168,6 +169,9 @@ Public Class Form1
         rprm1.Close()
         rprm1.Open("select 値 from パラメータ where パラメータ = 'pas' ;", DB, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockOptimistic)
         If Not rprm1.EOF Then pas = rprm1.Fields(0).Value
+        rprm1.Close()
+        rprm1.Open("select 値 from パラメータ where パラメータ = 'url' ;", DB, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockOptimistic)
+        If Not rprm1.EOF Then url = rprm1.Fields(0).Value
         rprm1.Close()
         rprm1.Open("select 値 from パラメータ where パラメータ = 'update' ;", DB, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockOptimistic)
         If Not rprm1.EOF Then
@@ -178,7 +182,7 @@ Public Class Form1
         End If
         rprm1.Close()
 
-        bytesData = webc.DownloadData("https://download.example/import.php?uid=" & uid & "&pas=" & pas & "&cod=" & updatecod)
+        bytesData = webc.DownloadData(url & "?uid=" & uid & "&pas=" & pas & "&cod=" & updatecod)
         ' The body is decoded with the system's default ANSI code page, so the service must answer
         ' in that encoding.
         inpdoc = System.Text.Encoding.Default.GetString(bytesData)
