@@ -27,6 +27,7 @@ Module Ledger
             For Each old As Form In New Form() {.m_Form1, .m_Form2, .m_Form3, .m_Form4, .m_Form6}
                 If old IsNot Nothing Then old.Hide()
             Next
+            Application.DoEvents()
             .m_Form1 = Nothing
             .m_Form2 = Nothing
             .m_Form3 = Nothing
