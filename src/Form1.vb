@@ -1105,7 +1105,7 @@ Public Class Form1
         tgt = 0
 
         rcat.Open("select カテゴリ名称,開始,終了 from カテゴリ where タブ名称 = '" & sqlesc(Label4.Text) & "' order by ID asc ;", DB, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockOptimistic)
-        Do
+        Do Until rcat.EOF
             If rcat.Fields(1).Value = 99 Then
                 rcst.Open("select sum(金額) from データ where タブ = '" & sqlesc(Label4.Text) & "' and カテゴリ = '" & sqlesc(rcat.Fields(0).Value.ToString) & "'" & lmt & " ;", DB, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockOptimistic)
                 If IsNumeric(rcst.Fields(0).Value) Then
@@ -1127,7 +1127,7 @@ Public Class Form1
             End If
             tgt = tgt + 1
             rcat.MoveNext()
-        Loop Until rcat.EOF
+        Loop
 
     End Sub
 

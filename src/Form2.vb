@@ -61,6 +61,8 @@ Public Class Form2
             dbexec(sql, vals)
         Next
 
+        ' The focus leaves the pages first: under Mono, clearing pages that hold it fails.
+        Form1.ActiveControl = Form1.ComboBox1
         Form1.TabControl1.TabPages.Clear()
         Form1.dispdata()
 

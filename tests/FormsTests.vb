@@ -24,6 +24,7 @@ Public Class FormsTests
     <Fact>
     Public Sub SettingsMakeATabWithCategoriesAndRebuildForm1()
         Dim f As Form1 = Start()
+        Find(Of Button)(f, "setBT0").Focus()
         Click(f, "setBT0")
         Dim settings As Form2 = WindowsApplication1.My.MyProject.Forms.Form2
 

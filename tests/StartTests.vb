@@ -24,6 +24,11 @@ Public Class StartTests
         Dim f As Form1 = Start()
         Assert.Equal({"未登録"}, f.TabControl1.TabPages.Cast(Of TabPage).Select(Function(p) p.Text))
         Assert.Equal({"帳簿x|0", "帳簿y|0"}, Sql("select * from パラメータ"))
+
+        ' A refresh on a tab without categories leaves it as it is.
+        Answers.Enqueue(DialogResult.Yes)
+        Click(f, "regBT0")
+        Assert.Equal({"最新情報に更新しますか。"}, Said)
     End Sub
 
     <Fact>
