@@ -61,8 +61,7 @@ Public Class Recordset
     End Sub
 
     Friend Sub Read(ByVal command As SqliteCommand)
-        rows.Clear()
-        position = 0
+        Close()
         Using reader As SqliteDataReader = command.ExecuteReader()
             While reader.Read()
                 Dim values(reader.FieldCount - 1) As Object
