@@ -41,12 +41,13 @@ Public Class Form1
     Dim op15BT() As Button
 
     ''' <summary>
-    ''' Saves the window position to パラメータ so the next start restores it. Form1_Load inserts both
-    ''' rows when they are missing, so these updates always have a row to hit.
+    ''' Saves the window position to パラメータ so the next start restores it; while minimized, the
+    ''' position it is restored to. Form1_Load inserts both rows when they are missing, so these
+    ''' updates always have a row to hit.
     ''' </summary>
     Private Sub Form1_Disposed(sender As Object, e As EventArgs) Handles Me.Disposed
-        Dim x As Integer = Me.Location.X
-        Dim y As Integer = Me.Location.Y
+        Dim x As Integer = If(Me.WindowState = FormWindowState.Minimized, Me.RestoreBounds.X, Me.Location.X)
+        Dim y As Integer = If(Me.WindowState = FormWindowState.Minimized, Me.RestoreBounds.Y, Me.Location.Y)
         ' Both updates must run before End, because End stops the whole process at once.
         DB.Execute("update パラメータ set 値 = '" & CStr(x) & "' where パラメータ = '帳簿x' ;")
         DB.Execute("update パラメータ set 値 = '" & CStr(y) & "' where パラメータ = '帳簿y' ;")
@@ -746,8 +747,8 @@ Public Class Form1
                 ' month. For example, cut-off 25 on the 10th starts on the 25th of last month.
                 ' DateSerial with Month - 1 rolls January back to December of the previous year.
                 If CInt(lmt) > day Then
-                    yr = Year(DateSerial(Year(Now), Month(Now) - 1, Format(Now, "dd")))
-                    mon = Month(DateSerial(Year(Now), Month(Now) - 1, Format(Now, "dd")))
+                    yr = Year(DateSerial(Year(Now), Month(Now) - 1, 1))
+                    mon = Month(DateSerial(Year(Now), Month(Now) - 1, 1))
                 Else
                     yr = Year(DateSerial(Year(Now), Month(Now), Format(Now, "dd")))
                     mon = Month(DateSerial(Year(Now), Month(Now), Format(Now, "dd")))
@@ -1074,8 +1075,8 @@ Public Class Form1
             day = Format(DateSerial(Year(Now), Month(Now), Format(Now, "dd")), "dd")
 
             If CInt(lmt) > day Then
-                yr = Year(DateSerial(Year(Now), Month(Now) - 1, Format(Now, "dd")))
-                mon = Month(DateSerial(Year(Now), Month(Now) - 1, Format(Now, "dd")))
+                yr = Year(DateSerial(Year(Now), Month(Now) - 1, 1))
+                mon = Month(DateSerial(Year(Now), Month(Now) - 1, 1))
             Else
                 yr = Year(DateSerial(Year(Now), Month(Now), Format(Now, "dd")))
                 mon = Month(DateSerial(Year(Now), Month(Now), Format(Now, "dd")))
@@ -1100,12 +1101,12 @@ Public Class Form1
         rprm.Close()
 
         ' Labels are addressed as tgt + key * 20, with tgt following the category rows in ID
-        ' order, just as dispdata laid them out.
+        ' order, just as dispdata laid them out. Only the first 20 categories have labels.
         key = TabControl1.SelectedIndex
         tgt = 0
 
         rcat.Open("select カテゴリ名称,開始,終了 from カテゴリ where タブ名称 = '" & sqlesc(Label4.Text) & "' order by ID asc ;", DB, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockOptimistic)
-        Do Until rcat.EOF
+        Do Until rcat.EOF Or tgt = 20
             If rcat.Fields(1).Value = 99 Then
                 rcst.Open("select sum(金額) from データ where タブ = '" & sqlesc(Label4.Text) & "' and カテゴリ = '" & sqlesc(rcat.Fields(0).Value.ToString) & "'" & lmt & " ;", DB, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockOptimistic)
                 If IsNumeric(rcst.Fields(0).Value) Then
@@ -1324,6 +1325,7 @@ Public Class Form1
                 If rprp.EOF Then Exit For
             Next
         End If
+        rprp.Close()
 
     End Sub
 

@@ -51,6 +51,20 @@ Public Class EntryTests
     End Sub
 
     <Fact>
+    Public Sub RefreshOfATabWithMoreThan20CategoriesLeavesTheNextTabAlone()
+        Dim cats As New List(Of String)
+        For n As Integer = 0 To 20
+            cats.Add("('生活費','c" & n & "',99,0)")
+        Next
+        Dim f As Form1 = Start("insert into タブ (タブ名称) values ('生活費'),('趣味');insert into カテゴリ (タブ名称,カテゴリ名称,開始,終了) values " & String.Join(",", cats) & ",('趣味','本',99,0)",
+            "insert into データ (日付,タブ,カテゴリ,用途,金額) values ('" & Today & "','生活費','c20','a',500),('" & Today & "','趣味','本','b',800)")
+
+        Answers.Enqueue(DialogResult.Yes)
+        Click(f, "regBT0")
+        Assert.Equal("800", Total(f, 20))
+    End Sub
+
+    <Fact>
     Public Sub PurposeListShowsTheCategorysNewestFirst()
         Dim rows As New List(Of String)
         For n As Integer = 10 To 39
