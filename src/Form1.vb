@@ -1183,8 +1183,7 @@ Public Class Form1
         Dim key As Integer
 
         item = MsgBox("入力情報をクリアします。よろしいですか。", vbYesNo, "メッセージ")
-        ' 6 is the value of vbYes.
-        If item = 6 Then
+        If item = vbYes Then
             key = TabControl1.SelectedIndex
             For add As Integer = 0 To 14
                 catCB(add + key * 15).SelectedIndex = 0
@@ -1199,7 +1198,7 @@ Public Class Form1
         Dim item As Integer
         item = MsgBox("終了します。よろしいですか。", vbYesNo, "メッセージ")
         ' Dispose raises Disposed, which saves the window position and ends the program.
-        If item = 6 Then Me.Dispose()
+        If item = vbYes Then Me.Dispose()
 
     End Sub
 
@@ -1219,11 +1218,11 @@ Public Class Form1
             path1 = ""
         End If
         If System.IO.File.Exists(path1) Then
-            Shell(path1, 1) ' arg=0:非表示, 1:通常, 2:最小化...
+            Shell(path1, AppWinStyle.NormalFocus)
         Else '相対パス
             filepath = System.IO.Path.GetDirectoryName(System.Reflection.Assembly.GetExecutingAssembly.Location) & "\"
             If System.IO.File.Exists(filepath & path1) Then
-                Shell(filepath & path1, 1) ' arg=0:非表示, 1:通常, 2:最小化...
+                Shell(filepath & path1, AppWinStyle.NormalFocus)
             End If
         End If
     End Sub

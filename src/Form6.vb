@@ -78,7 +78,7 @@ Public Class Form6
 
             ' Totals are cumulative up to each month. The largest sum across all 37 months sets
             ' the vertical scale.
-            rs.Open("select sum(積立予定),sum(利用予定) from データリスト where 種別 = '" & Replace(s, "'", "''") & "' and 年月 <= '" & day & "' ;", DB2, 0, 3)
+            rs.Open("select sum(積立予定),sum(利用予定) from データリスト where 種別 = '" & Replace(s, "'", "''") & "' and 年月 <= '" & day & "' ;", DB2, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockOptimistic)
 
             m11 = rs.Fields(0).Value.ToString
             ' SUM over no matching rows is NULL, which becomes an empty string here, so treat it
@@ -118,7 +118,7 @@ Public Class Form6
         ' The value at month -12 is only the start point of the first segment.
         day = Format(DateSerial(Year(Now), Month(Now) - 12, 1), "yyyyMM")
 
-        rs.Open("select sum(積立予定),sum(利用予定) from データリスト where 種別 = '" & Replace(s, "'", "''") & "' and 年月 <= '" & day & "' ;", DB2, 0, 3)
+        rs.Open("select sum(積立予定),sum(利用予定) from データリスト where 種別 = '" & Replace(s, "'", "''") & "' and 年月 <= '" & day & "' ;", DB2, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockOptimistic)
 
         m11 = rs.Fields(0).Value.ToString
         If m11 = "" Then
@@ -138,7 +138,7 @@ Public Class Form6
 
             day = Format(DateSerial(Year(Now), Month(Now) + i, 1), "yyyyMM")
 
-            rs.Open("select sum(積立予定),sum(利用予定) from データリスト where 種別 = '" & Replace(s, "'", "''") & "' and 年月 <= '" & day & "' ;", DB2, 0, 3)
+            rs.Open("select sum(積立予定),sum(利用予定) from データリスト where 種別 = '" & Replace(s, "'", "''") & "' and 年月 <= '" & day & "' ;", DB2, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockOptimistic)
 
             m11 = rs.Fields(0).Value.ToString
             If m11 = "" Then
@@ -164,7 +164,7 @@ Public Class Form6
         ' Actual and forecast balances are drawn only for the short-term plan; otherwise Wline
         ' stays hidden from the reset above.
         If s = "10" Then
-            rs2.Open("select * from パラメータ where パラメータ = 'タブ名称' ;", DB2, 0, 3)
+            rs2.Open("select * from パラメータ where パラメータ = 'タブ名称' ;", DB2, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockOptimistic)
             If rs2.EOF = False Then
                 m13 = rs2.Fields(1).Value.ToString
             Else
@@ -172,7 +172,7 @@ Public Class Form6
             End If
             rs2.Close()
 
-            rs2.Open("select * from パラメータ where パラメータ = 'カテゴリ名称' ;", DB2, 0, 3)
+            rs2.Open("select * from パラメータ where パラメータ = 'カテゴリ名称' ;", DB2, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockOptimistic)
             If rs2.EOF = False Then
                 m12 = rs2.Fields(1).Value.ToString
             Else
@@ -184,7 +184,7 @@ Public Class Form6
             day = Format(DateSerial(Year(Now), Month(Now) - 12, 1), "yyyyMM")
 
             ' Appending 99 to yyyyMM makes the string comparison include every day of that month.
-            rs.Open("select sum(金額) from データ where タブ = '" & Replace(m13, "'", "''") & "' and カテゴリ = '" & Replace(m12, "'", "''") & "' and 日付 <= '" & day & "99' ;", DB1, 0, 3)
+            rs.Open("select sum(金額) from データ where タブ = '" & Replace(m13, "'", "''") & "' and カテゴリ = '" & Replace(m12, "'", "''") & "' and 日付 <= '" & day & "99' ;", DB1, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockOptimistic)
             m11 = rs.Fields(0).Value.ToString
             If m11 = "" Then
                 m11 = "0"
@@ -196,7 +196,7 @@ Public Class Form6
 
                 day = Format(DateSerial(Year(Now), Month(Now) + i, 1), "yyyyMM")
 
-                rs.Open("select sum(金額) from データ where タブ = '" & Replace(m13, "'", "''") & "' and カテゴリ = '" & Replace(m12, "'", "''") & "' and 日付 <= '" & day & "99' ;", DB1, 0, 3)
+                rs.Open("select sum(金額) from データ where タブ = '" & Replace(m13, "'", "''") & "' and カテゴリ = '" & Replace(m12, "'", "''") & "' and 日付 <= '" & day & "99' ;", DB1, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockOptimistic)
                 m11 = rs.Fields(0).Value.ToString
                 If m11 = "" Then
                     m11 = "0"
@@ -214,7 +214,7 @@ Public Class Form6
 
             Next
 
-            rs2.Open("select * from パラメータ where パラメータ = '積立予定' ;", DB2, 0, 3)
+            rs2.Open("select * from パラメータ where パラメータ = '積立予定' ;", DB2, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockOptimistic)
             If rs2.EOF = False Then
                 m3_int = CInt(rs2.Fields(1).Value.ToString)
             Else
@@ -228,7 +228,7 @@ Public Class Form6
 
                 day = Format(DateSerial(Year(Now), Month(Now) + i, 1), "yyyyMM")
 
-                rs.Open("select sum(利用予定) from データリスト where 種別 = '" & Replace(s, "'", "''") & "' and 年月 = '" & day & "' ;", DB2, 0, 3)
+                rs.Open("select sum(利用予定) from データリスト where 種別 = '" & Replace(s, "'", "''") & "' and 年月 = '" & day & "' ;", DB2, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockOptimistic)
 
                 m11 = rs.Fields(0).Value.ToString
                 If m11 = "" Then
