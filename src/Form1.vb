@@ -63,21 +63,20 @@ Public Class Form1
         Dim day As Integer
         Dim filepath As String
         Dim k As Integer
-        Dim rcs As New ADODB.Recordset
         Dim rprm1 As New ADODB.Recordset
         Dim rprm2 As New ADODB.Recordset
         Dim rprm3 As New ADODB.Recordset
         Dim ystr As String
         Dim mstr As String
         Dim sstr As String
-        Dim y1 As Integer = Year(DateSerial(Year(Now), Month(Now), Format(Now, "dd")))
+        Dim y1 As Integer = Year(Now)
 
         ' The year list holds last, current and next year, so index 1 is the current year.
         For i As Integer = y1 - 1 To y1 + 1
             ComboBox1.Items.Add(CStr(i))
         Next
         ComboBox1.SelectedIndex = 1
-        k = Month(DateSerial(Year(Now), Month(Now), Format(Now, "dd")))
+        k = Month(Now)
         For i As Integer = 1 To 12
             ' Months and days are zero-padded so that ComboBox1 & ComboBox2 & ComboBox3 always
             ' gives an 8-character yyyyMMdd string. For example, month 3 becomes "03". That text
@@ -90,7 +89,7 @@ Public Class Form1
             ComboBox2.Items.Add(mstr)
         Next
         ComboBox2.SelectedIndex = k - 1
-        day = Format(DateSerial(Year(Now), Month(Now), Format(Now, "dd")), "dd")
+        day = Now.Day
         For i As Integer = 1 To 31
             If i < 10 Then
                 sstr = "0" & CStr(i)
@@ -111,14 +110,14 @@ Public Class Form1
         If Not rprm1.EOF Then
             ystr = rprm1.Fields(1).Value.ToString
         Else
-            ystr = CStr(0)
+            ystr = "0"
             DB.Execute("insert into パラメータ (パラメータ,値) values('帳簿x','0') ;")
         End If
         rprm2.Open("select * from パラメータ where パラメータ = '帳簿y' ;", DB, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockOptimistic)
         If Not rprm2.EOF Then
             mstr = rprm2.Fields(1).Value.ToString
         Else
-            mstr = CStr(0)
+            mstr = "0"
             DB.Execute("insert into パラメータ (パラメータ,値) values('帳簿y','0') ;")
         End If
         ' The position is applied before the form is first shown, so the window appears at the
@@ -320,7 +319,7 @@ Public Class Form1
             If rtab.Fields(0).Value = 0 Then
                 txp.Text = "未登録"
             Else
-                txp.Text = CStr(rtit.Fields(0).Value.ToString)
+                txp.Text = rtit.Fields(0).Value.ToString
             End If
 
             '操作ボタン行
@@ -741,7 +740,7 @@ Public Class Form1
             End If
 
             If CInt(lmt) > 0 Then
-                day = Format(DateSerial(Year(Now), Month(Now), Format(Now, "dd")), "dd")
+                day = Now.Day
 
                 ' A cut-off day later than today means the current period began in the previous
                 ' month. For example, cut-off 25 on the 10th starts on the 25th of last month.
@@ -750,8 +749,8 @@ Public Class Form1
                     yr = Year(DateSerial(Year(Now), Month(Now) - 1, 1))
                     mon = Month(DateSerial(Year(Now), Month(Now) - 1, 1))
                 Else
-                    yr = Year(DateSerial(Year(Now), Month(Now), Format(Now, "dd")))
-                    mon = Month(DateSerial(Year(Now), Month(Now), Format(Now, "dd")))
+                    yr = Year(Now)
+                    mon = Month(Now)
                 End If
 
                 ' The day and month are padded to two digits. For example, year Y, month 3 and
@@ -957,8 +956,6 @@ Public Class Form1
         Dim key As Integer
         Dim btn As Integer
         Dim rprp As New ADODB.Recordset
-        Dim rprm As New ADODB.Recordset
-        Dim rkey As New ADODB.Recordset
 
         key = TabControl1.SelectedIndex
         fbl = "none"
@@ -998,7 +995,6 @@ Public Class Form1
 
         ' The same timestamp is used for every row of this registration.
         dtt = Format(Now, "yyyyMMddHHmmss")
-        key = TabControl1.SelectedIndex
 
         For add As Integer = 0 To 14
 
@@ -1037,7 +1033,6 @@ Public Class Form1
             rprp.Close()
         Next
 
-        key = TabControl1.SelectedIndex
         For add As Integer = 0 To 14
             ' Index 0 is the blank item added in dispdata.
             catCB(add + key * 15).SelectedIndex = 0
@@ -1072,14 +1067,14 @@ Public Class Form1
             lmt = "0"
         End If
         If CInt(lmt) > 0 Then
-            day = Format(DateSerial(Year(Now), Month(Now), Format(Now, "dd")), "dd")
+            day = Now.Day
 
             If CInt(lmt) > day Then
                 yr = Year(DateSerial(Year(Now), Month(Now) - 1, 1))
                 mon = Month(DateSerial(Year(Now), Month(Now) - 1, 1))
             Else
-                yr = Year(DateSerial(Year(Now), Month(Now), Format(Now, "dd")))
-                mon = Month(DateSerial(Year(Now), Month(Now), Format(Now, "dd")))
+                yr = Year(Now)
+                mon = Month(Now)
             End If
 
             If CInt(lmt) < 10 Then
