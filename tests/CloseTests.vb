@@ -1,7 +1,7 @@
 Imports System.Runtime.InteropServices
 
 ''' <summary>
-''' J10: closing Form1 ends the program (End), so it runs in a child process, started as the README
+''' Closing Form1 ends the program (End), so it runs in a child process, started as the README
 ''' starts it, moved with xdotool and closed as a window manager closes a window.
 ''' </summary>
 Public Class CloseTests

@@ -1,4 +1,4 @@
-''' <summary>Form1's own jobs on a tab: J3 to J9.</summary>
+''' <summary>Form1's own jobs on a tab.</summary>
 Public Class EntryTests
 
     Const Seed As String = "insert into タブ (タブ名称) values ('生活費'),('趣味');" &

@@ -1,4 +1,4 @@
-''' <summary>The forms behind the password gate, 設定 and 修正: J2, J11 and J12.</summary>
+''' <summary>The forms behind the password gate, 設定 and 修正.</summary>
 Public Class FormsTests
 
     <Fact>

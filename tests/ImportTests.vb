@@ -1,4 +1,4 @@
-''' <summary>J13: Form1.autodownload against the ImportServer stand-in.</summary>
+''' <summary>Form1.autodownload against the ImportServer stand-in.</summary>
 Public Class ImportTests
 
     <Fact>

@@ -1,4 +1,4 @@
-''' <summary>J1 start and J14 graph.</summary>
+''' <summary>The start and the savings-plan graph.</summary>
 Public Class StartTests
 
     Const Seed As String = "insert into タブ (ID,タブ名称) values (2,'趣味'),(1,'生活費');" &
