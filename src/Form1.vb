@@ -66,7 +66,7 @@ Public Class Form1
         Dim rprm1 As New ADODB.Recordset
         Dim rprm2 As New ADODB.Recordset
         Dim rprm3 As New ADODB.Recordset
-        Dim ystr As String
+        Dim xstr As String
         Dim mstr As String
         Dim sstr As String
         Dim y1 As Integer = Year(Now)
@@ -108,9 +108,9 @@ Public Class Form1
         ' updates in Form1_Disposed have a row to change.
         rprm1.Open("select * from パラメータ where パラメータ = '帳簿x' ;", DB, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockOptimistic)
         If Not rprm1.EOF Then
-            ystr = rprm1.Fields(1).Value.ToString
+            xstr = rprm1.Fields(1).Value.ToString
         Else
-            ystr = "0"
+            xstr = "0"
             DB.Execute("insert into パラメータ (パラメータ,値) values('帳簿x','0') ;")
         End If
         rprm2.Open("select * from パラメータ where パラメータ = '帳簿y' ;", DB, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockOptimistic)
@@ -122,7 +122,7 @@ Public Class Form1
         End If
         ' The position is applied before the form is first shown, so the window appears at the
         ' saved place.
-        Me.SetDesktopLocation(CInt(ystr), CInt(mstr))
+        Me.SetDesktopLocation(CInt(xstr), CInt(mstr))
 
         rprm3.Open("select 値 from パラメータ where パラメータ = 'パスワード' ;", DB, ADODB.CursorTypeEnum.adOpenForwardOnly, ADODB.LockTypeEnum.adLockOptimistic)
         ' When a パスワード row exists, this handler does not call dispdata, and the tabs stay unbuilt

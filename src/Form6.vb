@@ -45,7 +45,7 @@ Public Class Form6
         Dim m11 As String
         Dim m12 As String
         Dim m13 As String
-        Dim m1_int As Double
+        Dim LineY As Double
         Dim M_param As Integer
         Dim m2_int As Integer
         Dim m3_int As Integer
@@ -110,7 +110,7 @@ Public Class Form6
 
         ' Pixels per stored unit over the 200-pixel plot height, which runs from y 210 up to y 10.
         ' With M_max 125, a total of 625,000 sits 100 pixels up, at y 110.
-        m1_int = 200 / M_max / 10000
+        LineY = 200 / M_max / 10000
         ' 36 monthly steps across x 40 to 610. Month i ends at 40 + LineX * (i + 12), so month 0
         ' lands on x 230, month 12 on 420 and month 24 on 610, under the date labels.
         LineX = 570 / 36
@@ -150,8 +150,8 @@ Public Class Form6
             End If
             m2_int = CInt(m11) + CInt(m12)
 
-            Vline(i + 12).StartPoint = New Point(40 + LineX * (i + 11), 210 - M_param * m1_int)
-            Vline(i + 12).EndPoint = New Point(40 + LineX * (i + 12), 210 - m2_int * m1_int)
+            Vline(i + 12).StartPoint = New Point(40 + LineX * (i + 11), 210 - M_param * LineY)
+            Vline(i + 12).EndPoint = New Point(40 + LineX * (i + 12), 210 - m2_int * LineY)
             Vline(i + 12).Visible = True
 
             ' Carry this end point into the next segment so the segments join.
@@ -203,8 +203,8 @@ Public Class Form6
                 End If
                 m2_int = CInt(m11)
 
-                Wline(i + 12).StartPoint = New Point(40 + LineX * (i + 11), 210 - M_param * m1_int)
-                Wline(i + 12).EndPoint = New Point(40 + LineX * (i + 12), 210 - m2_int * m1_int)
+                Wline(i + 12).StartPoint = New Point(40 + LineX * (i + 11), 210 - M_param * LineY)
+                Wline(i + 12).EndPoint = New Point(40 + LineX * (i + 12), 210 - m2_int * LineY)
                 Wline(i + 12).Visible = True
 
 
@@ -239,8 +239,8 @@ Public Class Form6
 
                 rs.Close()
 
-                Wline(i + 12).StartPoint = New Point(40 + LineX * (i + 11), 210 - M_param * m1_int)
-                Wline(i + 12).EndPoint = New Point(40 + LineX * (i + 12), 210 - m2_int * m1_int)
+                Wline(i + 12).StartPoint = New Point(40 + LineX * (i + 11), 210 - M_param * LineY)
+                Wline(i + 12).EndPoint = New Point(40 + LineX * (i + 12), 210 - m2_int * LineY)
                 Wline(i + 12).Visible = True
 
                 M_param = m2_int
